@@ -158,7 +158,7 @@ Friend Module Runtime
                     If FileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                         Option1.OutputFile = FileDialog.FileName
                     End If
-                Case ConsoleKey.S
+                Case ConsoleKey.I
                     Console.WriteLine(Language.Translate("ConsoleRuntime.Option.EnterOutput"))
                     Option1.OutputFile = Console.ReadLine
             End Select
@@ -166,8 +166,8 @@ Friend Module Runtime
 
         '选择需要转换的成组
         If ExportGroup <> "" Then
-            ' Split keeps the spaces around names, so "a, b" gives "a" and " b".
-            Option1.ExportGroups = Split(ExportGroup, ",")
+            ' Each name is trimmed, so "a, b" gives "a" and "b".
+            Option1.ExportGroups = Split(ExportGroup, ",").Select(Function(Name) Name.Trim).ToArray
         End If
 
         '开始转换输入文件
@@ -185,7 +185,7 @@ Friend Module Runtime
     ''' not reset apart from its warnings.
     ''' </summary>
     Public Sub ParseSingleFile(ByVal Input As String, ByRef Args As Dictionary(Of String, String), ByRef Preference As ConvertOption)
-        Input = Input.Trim
+        Input = IO.Path.GetFullPath(Input.Trim)
         Console.WriteLine()
         ' A missing file ends the whole program, even when it was reached from a route reference.
         If Not IO.File.Exists(Input) Then
@@ -352,11 +352,11 @@ Friend Module Runtime
                     '写入文件
                     Dim SaveName As String
                     ' This overwrites the route itself. Otherwise the name is the base name plus
-                    ' the translated suffix, with no folder.
+                    ' the translated suffix, beside the route.
                     If Preference.EnableRouteChange Then
                         SaveName = Input
                     Else
-                        SaveName = IO.Path.GetFileNameWithoutExtension(Input) & Language.Translate("FileType.ConvertedRoute")
+                        SaveName = IO.Path.Combine(IO.Path.GetDirectoryName(Input), IO.Path.GetFileNameWithoutExtension(Input) & Language.Translate("FileType.ConvertedRoute"))
                     End If
                     ' The file header goes before the rewritten route text, and an existing file
                     ' of that name is replaced.
