@@ -2,7 +2,7 @@
 ''' Reads the [Motor] section of sound.cfg: "index = file", the file relative to the train folder.
 ''' </summary>
 Public Class SoundParser
-    Private MotorSounds As New Dictionary(Of Integer, String)
+    Friend MotorSounds As New Dictionary(Of Integer, String)
 
     Public Sub New(ByVal Text As String, ByVal TrainFolder As String)
         Dim Section As String = ""

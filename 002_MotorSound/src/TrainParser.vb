@@ -29,6 +29,7 @@ Public Class TrainParser
                 Continue For
             End If
             LineInSection += 1
+            If Section <> "#HANDLE" And Section <> "#PERFORMANCE" And Section <> "#ACCELERATION" Then Continue For
             Dim Values As Double() = Line.Split(",").Select(Function(Value) Double.Parse(Value.Trim, Globalization.CultureInfo.InvariantCulture)).ToArray
             Select Case Section
                 Case "#HANDLE"
