@@ -13,7 +13,7 @@ Public Class JobTests
     <Fact>
     Public Sub HelpLanguagesAndArguments()
         Dim Output As String = Program.Run("-help -noendhalt -lang=zh-cn -checkinput -File=a=b")
-        Assert.Contains("[file=a=b]", Output)
+        Assert.Contains("[help=] [noendhalt=] [lang=zh-cn] [checkinput=] [file=a=b]", Output)
         Assert.Contains("用法", Output)
         Assert.Contains("-vxround=n", Program.Run("-help -noendhalt -lang=en-us"))
         ' With no language file the user is asked whether to go on with the keys.

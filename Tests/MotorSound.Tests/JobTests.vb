@@ -13,6 +13,10 @@ Public Class JobTests
         Assert.Equal(1, Main.LanguageCombo.SelectedIndex)
         Main.LoadLanguage("en-us")
         Assert.Equal("Motor Sound Editor", Main.Text)
+        ' Closing releases the sound; the next use starts a new form.
+        Main.Close()
+        Assert.True(Main.IsDisposed)
+        Assert.NotSame(Main, TrainFolder.Form)
     End Sub
 
     <Fact>
