@@ -15,7 +15,7 @@ Public Class LangFile
     ''' </summary>
     Public Sub Load(ByVal AppName As String, ByVal LangName As String)
         Dim FileName As String = IO.Path.Combine(GetFolder, LangName.ToLower & ".txt")
-        If LangName = "" OrElse Not IO.File.Exists(FileName) Then FileName = IO.Path.Combine(GetFolder, "en-us.txt")
+        If Not IO.File.Exists(FileName) Then FileName = IO.Path.Combine(GetFolder, "en-us.txt")
         If Not IO.File.Exists(FileName) Then Throw New IO.FileNotFoundException("No language file", FileName)
         Texts.Clear()
         Dim Section As String = ""

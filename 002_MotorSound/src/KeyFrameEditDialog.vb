@@ -21,7 +21,7 @@ Public Class KeyFrameEditDialog
         GainUpDown.Value = KeyFrame.Gain
         PitchUpDown.Value = KeyFrame.Pitch
         DisableInterpolationCheckBox.Checked = KeyFrame.DisableInterpolation
-        ActiveControl = {SoundIndexUpDown, GainUpDown, PitchUpDown}(Math.Max(0, Math.Min(2, EditPoint - 1)))
+        ActiveControl = {SoundIndexUpDown, GainUpDown, PitchUpDown}(EditPoint - 1)
     End Sub
 
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click

@@ -7,11 +7,10 @@ Public Class JobTests
     Public Sub StartsInTheLanguageAndSwitches()
         Dim Main As MotorSound.MainForm = TrainFolder.Form
         Assert.Equal({"en-us", "zh-cn"}, Main.LanguageCombo.Items.Cast(Of KeyValuePair(Of String, String)).Select(Function(Item) Item.Key))
-        Main.LoadLanguage("zh-cn")
+        Main.LanguageCombo.SelectedIndex = 1
         Assert.Equal("文件", Main.FileToolStripMenuItem.Text)
         Assert.Equal("牵引 1", Main.Language.Translate("TimeLine.Track0"))
-        Assert.Equal(1, Main.LanguageCombo.SelectedIndex)
-        Main.LoadLanguage("en-us")
+        Main.LanguageCombo.SelectedIndex = 0
         Assert.Equal("Motor Sound Editor", Main.Text)
         ' Closing releases the sound; the next use starts a new form.
         Main.Close()
@@ -99,9 +98,9 @@ Public Class JobTests
         Data.SoundData(0).Clear()
         Main.MaximumSpeedUpDown.Value = 100
         Main.OpenFolder(Train.Folder)
-        Assert.Equal(60, Main.MaximumSpeedUpDown.Value)
+        Assert.Equal(60D, Main.MaximumSpeedUpDown.Value)
         Assert.True(Main.AutoStopCheckBox.Checked)
-        Assert.Equal(5, Main.ResetSpeed.Value)
+        Assert.Equal(5D, Main.ResetSpeed.Value)
         Assert.Equal(1.6, Data.SoundData(0)(1).Pitch)
         Assert.True(Data.SoundData(3).Single.DisableInterpolation)
         Train.Answer(DialogResult.OK, Sub() Main.SaveToolStripMenuItem.PerformClick())
@@ -109,7 +108,7 @@ Public Class JobTests
 
         Train.Answer(DialogResult.OK, Sub() Main.ExportToolStripMenuItem.PerformClick())
         Dim Lines As String() = IO.File.ReadAllLines(Train.Path("train.dat"))
-        Assert.Equal(TrainFolder.TrainDat.Split(vbLf).Take(10), Lines.Skip(1).Take(10))
+        Assert.Equal(TrainFolder.TrainDat.Split(vbLf(0)).Take(10), Lines.Skip(1).Take(10))
         Assert.Equal(4 + 4 * 1501, Lines.Count(Function(Line) Line.StartsWith("#MOTOR_") Or Line.Contains(",")) - 2)
         Dim P1 As Integer = Array.IndexOf(Lines, "#MOTOR_P1")
         Assert.Equal({"0,80,64", "0,82,67", "0,83,69"}, Lines.Skip(P1 + 1).Take(3))

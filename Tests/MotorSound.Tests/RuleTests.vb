@@ -11,7 +11,7 @@ Public Class RuleTests
         Assert.Equal(2.0 * 40 / 60, Train.GetAcceleration(1, 60), 6)
         Assert.Equal(2.0 * 40 * 80 / 100 ^ 2, Train.GetAcceleration(1, 100), 6)
         Assert.Equal(3.0, Train.GetAcceleration(5, 40), 6)
-        Assert.Equal(0, Train.GetAcceleration(0, 40))
+        Assert.Equal(0.0, Train.GetAcceleration(0, 40))
         Assert.Equal(-3.0, Train.GetAcceleration(-3, 40), 6)
     End Sub
 
