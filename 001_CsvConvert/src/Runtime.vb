@@ -185,7 +185,7 @@ Friend Module Runtime
     ''' not reset apart from its warnings.
     ''' </summary>
     Public Sub ParseSingleFile(ByVal Input As String, ByRef Args As Dictionary(Of String, String), ByRef Preference As ConvertOption)
-        Input = IO.Path.GetFullPath(Input.Trim)
+        Input = Input.Trim
         Console.WriteLine()
         ' A missing file ends the whole program, even when it was reached from a route reference.
         If Not IO.File.Exists(Input) Then
@@ -193,6 +193,8 @@ Friend Module Runtime
             ZDMUtilty.Utilty.ConsoleReadBoolean(Language.Translate("ConsoleRuntime.PressEnterToExit"), ConsoleKey.Enter, ConsoleKey.Enter, ConsoleKey.Enter)
             End
         End If
+        ' The full path keeps naming this file after the current folder moves below.
+        Input = IO.Path.GetFullPath(Input)
         Dim Result As String = ZDMUtilty.Utilty.ReadAllText(Input)
         ' Later relative paths resolve against this folder. Each nested call for a referenced
         ' model moves it to that model's folder, and it is not restored afterwards.
