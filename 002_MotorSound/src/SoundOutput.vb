@@ -40,15 +40,12 @@ Public Module SoundOutput
 
     ''' <summary>
     ''' Reads a PCM .wav (8 or 16 bit, mono or stereo) into the buffer; a missing file leaves it
-    ''' empty. Sources holding the buffer are unbound first, as OpenAL requires.
+    ''' empty. Sources holding the buffer are unbound (and so stopped) first, as OpenAL requires.
     ''' </summary>
     Public Sub LoadSound(ByVal Buffer As Integer, ByVal Path As String)
         If Sources Is Nothing Then Exit Sub
         For Source As Integer = 0 To Sources.Length - 1
-            If Bound(Source) = Buffer Then
-                StopSound(Source)
-                MatchSound(Source, -1)
-            End If
+            If Bound(Source) = Buffer Then MatchSound(Source, -1)
         Next
         Dim Channels As Integer = 1, Bits As Integer = 16, Rate As Integer = 22050
         Dim Data As Byte() = {}
