@@ -1,3 +1,5 @@
+' One test at a time: the test host under Mono has crashed with two test classes running side by side.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' Runs CsvConvert.exe as a child process in a folder of its own. Keys, when given, are typed one
 ''' by one into a terminal (script), as the program reads them with Console.ReadKey.
@@ -36,6 +38,8 @@ Public Class Program
         Info.RedirectStandardOutput = True
         Info.WorkingDirectory = Folder
         Info.EnvironmentVariables.Item("MONO_IOMAP") = "all"
+        Info.EnvironmentVariables.Item("LANG") = "C.UTF-8"
+        Info.StandardOutputEncoding = Text.Encoding.UTF8
         Using Process As Diagnostics.Process = Diagnostics.Process.Start(Info)
             Dim Output = Process.StandardOutput.ReadToEndAsync
             Threading.Thread.Sleep(If(Keys.Length = 0, 0, 1500))

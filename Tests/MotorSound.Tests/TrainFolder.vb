@@ -1,3 +1,4 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' A train folder written for a test, and the program's main form (its default instance, as the
 ''' program itself runs it) with a timer that answers the message boxes it shows.
