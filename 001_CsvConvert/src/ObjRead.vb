@@ -71,8 +71,10 @@ Public Class ObjRead
                         Dim Parts As String() = Word.Split("/")
                         Dim Corner As Integer() = {-1, -1, -1}
                         For Part As Integer = 0 To Math.Min(Parts.Length, 3) - 1
-                            If Part = 0 Or Parts(Part) <> "" Then Corner(Part) = ResolveIndex(Parts(Part), Counts(Part))
-                            If Corner(Part) = -1 And (Part = 0 Or Parts(Part) <> "") Then Face = Nothing
+                            If Part = 0 Or Parts(Part) <> "" Then
+                                Corner(Part) = ResolveIndex(Parts(Part), Counts(Part))
+                                If Corner(Part) = -1 Then Face = Nothing
+                            End If
                         Next
                         If Face Is Nothing Then
                             ' The whole face is skipped.

@@ -26,7 +26,6 @@ Public Module SoundOutput
     Public Sub ALFinalize()
         If Sources Is Nothing Then Exit Sub
         For Source As Integer = 0 To Sources.Length - 1
-            StopSound(Source)
             MatchSound(Source, -1)
         Next
         AL.DeleteSources(Sources)
