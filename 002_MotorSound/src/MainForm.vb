@@ -326,7 +326,10 @@ Public Class MainForm
         ' The reference can't start while preview runs, so the box unchecks itself.
         If ReferenceCheckBox.Checked Then
             If SimulateCheckBox.Checked Then
+                ' Unchecking it must not run the branch below, which would stop preview too.
+                RemoveHandler ReferenceCheckBox.CheckedChanged, AddressOf ReferenceCheckBox_CheckedChanged
                 ReferenceCheckBox.Checked = False
+                AddHandler ReferenceCheckBox.CheckedChanged, AddressOf ReferenceCheckBox_CheckedChanged
                 Exit Sub
             End If
             ' Holding Ctrl starts preview as well. The speed reset below runs after it, so both
@@ -399,8 +402,9 @@ Public Class MainForm
         Dim MotorNames As String() = {"#MOTOR_P1", "#MOTOR_P2", "#MOTOR_B1", "#MOTOR_B2"}
         For i As Integer = 0 To 3 Step 1
             DatFile.WriteLine(MotorNames(i))
-            For k As Double = 0 To TimeLineEditControl1.MaximumSpeed Step 0.2
-                Dim CurrentPoint As TimeLineEditControl.MotorSoundKey = TimeLineEditControl1.Data.GetInsertKey(i, k * 5)
+            ' One line per timeline slot of 0.2 km/h, up to the top speed.
+            For k As Integer = 0 To TimeLineEditControl1.MaximumSpeed
+                Dim CurrentPoint As TimeLineEditControl.MotorSoundKey = TimeLineEditControl1.Data.GetInsertKey(i, k)
                 ' Pitch is written ×100 and gain ×128 rounded. Pitch 1.25 and gain 0.5 give 125
                 ' and 64.
                 DatFile.WriteLine(CurrentPoint.SoundIndex & "," & (CurrentPoint.Pitch * 100) & "," & Math.Round(CurrentPoint.Gain * 128))
@@ -411,7 +415,7 @@ Public Class MainForm
         MsgBox(Language.Translate("Message.ExportFinish"), MsgBoxStyle.Information)
     End Sub
 
-    Private Sub MainForm_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs) Handles Me.PreviewKeyDown
+    Private Sub MainForm_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' KeyPreview is on, so Enter toggles preview from any control.
             SimulateCheckBox.Checked = Not SimulateCheckBox.Checked

@@ -160,7 +160,12 @@ Public Class TimeLineEditControl
       Graphics.FillRectangle(New SolidBrush(Color.FromArgb(128, 255, 0, 0)), New Rectangle(0, 0, 40, Panel.Height))
     End If
     Graphics.DrawRectangle(Pens.Black, New Rectangle(0, 0, Panel.Width * iScaleMultiply, Panel.Height))
-    Panel.CreateGraphics.DrawImage(UI, 0, 0)
+    Using PanelGraphics As Graphics = Panel.CreateGraphics
+      PanelGraphics.DrawImage(UI, 0, 0)
+    End Using
+    TextFont.Dispose()
+    Graphics.Dispose()
+    UI.Dispose()
   End Sub
 
   Private Sub TimeLineEditControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -179,7 +184,7 @@ Public Class TimeLineEditControl
     ' With the default LargeChange of 10, the highest value a user can scroll to is Maximum - 9,
     ' so the extra 10 lets the last slot reach the view.
     ScrollBar.Maximum = Math.Max(0, MaximumSpeed - Availableslots + 10)
-    If ScrollBar.Value > ScrollBar.Maximum - 9 Then ScrollBar.Value = ScrollBar.Maximum - 9
+    If ScrollBar.Value > ScrollBar.Maximum - 9 Then ScrollBar.Value = Math.Max(0, ScrollBar.Maximum - 9)
   End Sub
 
   Private Sub ScrollBar_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles ScrollBar.Scroll

@@ -29,7 +29,8 @@ Public Class JobTests
     Public Sub ConvertsOneModelOrSeveral()
         WriteModel("a", "front")
         WriteModel("b", "back")
-        Program.Run(NoHalt & """-file=" & Program.Path("a.obj") & ", " & Program.Path("b.obj") & """")
+        ' A bare name is found in the folder the program starts in.
+        Program.Run(NoHalt & """-file=a.obj, " & Program.Path("b.obj") & """")
         For Each Name As String In {"a.obj.csv", "b.obj.csv"}
             Dim Result As String = Program.Read(Name)
             Assert.StartsWith(Global.CsvConvert.My.Resources.FileHead.Trim, Result.Trim(ChrW(&HFEFF)))

@@ -72,6 +72,9 @@ Public Class JobTests
         Dim Main As MotorSound.MainForm = TrainFolder.Form
         Main.MaximumSpeedUpDown.Value = 150
         Assert.Equal(750, Main.TimeLineEditControl1.MaximumSpeed)
+        ' Fewer slots than the timeline shows keep it at its start.
+        Main.TimeLineEditControl1.MaximumSpeed = 20
+        Assert.Equal(0, Main.TimeLineEditControl1.ScrollBar.Value)
         Main.TimeLineEditControl1.Data.SoundData(0).Add(New MotorSound.TimeLineEditControl.MotorSoundKey(10, 0, 1, 1, False))
         Train.Answer(DialogResult.No, Sub() Main.CopyMotorButton.PerformClick())
         Assert.Empty(Main.TimeLineEditControl1.Data.SoundData(2))
@@ -109,10 +112,11 @@ Public Class JobTests
         Train.Answer(DialogResult.OK, Sub() Main.ExportToolStripMenuItem.PerformClick())
         Dim Lines As String() = IO.File.ReadAllLines(Train.Path("train.dat"))
         Assert.Equal(TrainFolder.TrainDat.Split(vbLf(0)).Take(10), Lines.Skip(1).Take(10))
-        Assert.Equal(4 + 4 * 1501, Lines.Count(Function(Line) Line.StartsWith("#MOTOR_") Or Line.Contains(",")) - 2)
+        ' One line per 0.2 km/h from 0 to the top speed of 60 km/h.
+        Assert.Equal(4 + 4 * 301, Lines.Count(Function(Line) Line.StartsWith("#MOTOR_") Or Line.Contains(",")) - 2)
         Dim P1 As Integer = Array.IndexOf(Lines, "#MOTOR_P1")
         Assert.Equal({"0,80,64", "0,82,67", "0,83,69"}, Lines.Skip(P1 + 1).Take(3))
-        Assert.Equal("1,160,192", Lines(P1 + 251))
+        Assert.Equal({"1,160,192", "1,160,192"}, {Lines(P1 + 51), Lines(P1 + 301)})
         Assert.Equal("2,125,128", Lines(Array.IndexOf(Lines, "#MOTOR_B2") + 21))
     End Sub
 
