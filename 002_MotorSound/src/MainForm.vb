@@ -311,7 +311,7 @@ Public Class MainForm
         End If
     End Sub
 
-    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles HandleTrackBar.Scroll
+    Private Sub HandleTrackBar_Scroll(sender As Object, e As EventArgs) Handles HandleTrackBar.Scroll
         Dim Notch As Integer = HandleTrackBar.Value - TrainDatData.BrakeNotches
         If Notch < 0 Then
             HandlePosition.Text = "B" & (0 - Notch).ToString

@@ -125,7 +125,7 @@ Public Class JobTests
         Dim Train As TrainFolder = OpenTrain()
         Dim Main As MotorSound.MainForm = TrainFolder.Form
         Main.HandleTrackBar.Value = 6
-        TrainFolder.Raise(Main, "TrackBar1_Scroll", EventArgs.Empty)
+        TrainFolder.Raise(Main, "HandleTrackBar_Scroll", EventArgs.Empty)
         Assert.Equal("P2", Main.HandlePosition.Text)
         Main.AutoResetCheckBox.Checked = False
         Main.AutoStopCheckBox.Checked = True
@@ -141,7 +141,7 @@ Public Class JobTests
         Assert.True(Main.TimeLineEditControl1.AllowEdit)
         ' Braking at B2 (2 of 4 notches of 4.0 km/h/s) below the cut-off resets to the reset speed.
         Main.HandleTrackBar.Value = 2
-        TrainFolder.Raise(Main, "TrackBar1_Scroll", EventArgs.Empty)
+        TrainFolder.Raise(Main, "HandleTrackBar_Scroll", EventArgs.Empty)
         Assert.Equal("B2", Main.HandlePosition.Text)
         Main.AutoResetCheckBox.Checked = True
         Main.CutOffSpeed.Value = 10
