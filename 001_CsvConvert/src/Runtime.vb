@@ -131,8 +131,7 @@ Friend Module Runtime
             Console.Write(Language.Translate("ConsoleRuntime.Option.OutputTarget"))
             Dim InputKey As ConsoleKey = ConsoleKey.NoName
             Do
-                Dim InputResult As ConsoleKeyInfo = Console.ReadKey(True)
-                InputKey = InputResult.Key
+                InputKey = Console.ReadKey(True).Key
             Loop Until InputKey = ConsoleKey.F Or InputKey = ConsoleKey.D Or InputKey = ConsoleKey.I Or InputKey = ConsoleKey.Enter
             If InputKey <> ConsoleKey.Enter Then Console.WriteLine(InputKey.ToString) Else Console.WriteLine()
             Select Case InputKey
